@@ -239,7 +239,7 @@ Public Class Form1
     End Sub
 
     Private Sub DoNext3()
-        Dim doc As HTMLDocument = Nothing
+        Dim doc As mshtml.HTMLDocument = Nothing
         Dim theForm As HTMLFormElement = Nothing
         Dim elements As IHTMLElementCollection = Nothing
         Dim errorString As String = "このページは表示できません"
@@ -745,7 +745,7 @@ Public Class Form1
             If linkItemList.Count > 0 Then
                 For Each fileName As String In Directory.GetFiles("Temp")
                     Try
-                        Dim upName As String = fileName.Substring(fileName.LastIndexOf("\") + 1)
+                        Dim upName As String = Path.GetFileName(fileName)
 
                         Dim upUri As Uri = New Uri(userName + upName)
                         ftpReq = CType(WebRequest.Create(upUri), FtpWebRequest)
