@@ -127,7 +127,9 @@ Public Class FormHelp
         Text = "ヘルプ"
         ClientSize = New Drawing.Size(560, 420)
         StartPosition = FormStartPosition.CenterParent
-        Controls.Add(New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both,
-                                       .Dock = DockStyle.Fill, .Text = MainClass.ReadMe.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)})
+        Dim box As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both,
+                                     .Dock = DockStyle.Fill, .Text = MainClass.ReadMe.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)}
+        Controls.Add(box)
+        AddHandler Shown, Sub() box.Select(0, 0)
     End Sub
 End Class
