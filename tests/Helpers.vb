@@ -5,6 +5,7 @@ Imports System.Text
 Imports MySettings = WebSiteAutoGenToolForAmazon.My.MySettings
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: AssemblyFixture(GetType(Servers))>
 
 ''' <summary>
 ''' Each test starts from default settings and fresh files in the program folder (the test
@@ -81,13 +82,16 @@ Public MustInherit Class FormTest
     End Sub
 End Class
 
-''' <summary>The site stand-in and pyftpdlib, started once for the test run on free local ports.</summary>
-Public Module Servers
-    Public FtpRoot As String
-    Private ftpPort As Integer
-    Private ReadOnly processes As New List(Of Process)
+''' <summary>The site stand-in and pyftpdlib, started once for the test run on free local ports
+''' and stopped when it ends.</summary>
+Public NotInheritable Class Servers
+    Implements IDisposable
 
-    Public Sub Start()
+    Public Shared FtpRoot As String
+    Private Shared ftpPort As Integer
+    Private Shared ReadOnly processes As New List(Of Process)
+
+    Public Shared Sub Start()
         If processes.Count > 0 Then Return
         Dim sitePort = FreePort()
         ftpPort = FreePort()
@@ -95,7 +99,6 @@ Public Module Servers
         Directory.CreateDirectory(FtpRoot)
         processes.Add(Quiet("mono " + Path.Combine(Application.StartupPath, "Site.exe") + $" {sitePort} associate-22 password"))
         processes.Add(Quiet($"/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p {ftpPort} -w -d {FtpRoot} -u amazon -P amazon"))
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() processes.ForEach(Sub(p) p.Kill())
         Environment.SetEnvironmentVariable("WEBBROWSER_SERVER", $"http://127.0.0.1:{sitePort}/")
         For Each port In {sitePort, ftpPort}
             Dim watch = Stopwatch.StartNew()
@@ -106,23 +109,23 @@ Public Module Servers
     End Sub
 
     ''' <summary>An ftp.txt line for a folder of the FTP server, which it creates.</summary>
-    Public Function FtpLine(folder As String) As String
+    Public Shared Function FtpLine(folder As String) As String
         Directory.CreateDirectory(Path.Combine(FtpRoot, folder))
         Return $"amazon,amazon,127.0.0.1:{ftpPort}/{folder},www.example.com/{folder}"
     End Function
 
-    Private Function Quiet(command As String) As Process
+    Private Shared Function Quiet(command As String) As Process
         Return Process.Start(New ProcessStartInfo("/bin/sh", "-c 'exec " + command + " >/dev/null 2>&1'") With {.UseShellExecute = False})
     End Function
 
-    Private Function FreePort() As Integer
+    Private Shared Function FreePort() As Integer
         Dim listener As New TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
     End Function
 
-    Private Function Listening(port As Integer) As Boolean
+    Private Shared Function Listening(port As Integer) As Boolean
         Try
             Using client As New TcpClient("127.0.0.1", port)
                 Return True
@@ -131,4 +134,9 @@ Public Module Servers
             Return False
         End Try
     End Function
-End Module
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        processes.ForEach(Sub(p) p.Kill())
+        If FtpRoot IsNot Nothing Then Directory.Delete(FtpRoot, True)
+    End Sub
+End Class
