@@ -9,8 +9,9 @@ Imports MySettings = WebSiteAutoGenToolForAmazon.My.MySettings
 
 ''' <summary>
 ''' Each test starts from default settings and fresh files in the program folder (the test
-''' folder), drives Form1 in this thread's message loop, and ends with every form closed. Message
-''' boxes are answered and their text kept; a dialog is handed to Dialog.
+''' folder), drives Form1 in this thread's message loop, and ends with every form closed and the
+''' timers and browser of each Form1 stopped (a tick re-arms Timer1 after the run has closed its
+''' window). Message boxes are answered and their text kept; a dialog is handed to Dialog.
 ''' </summary>
 Public MustInherit Class FormTest
     Implements IDisposable
@@ -18,6 +19,7 @@ Public MustInherit Class FormTest
     Protected Shared ReadOnly Folder As String = Application.StartupPath
     Protected Shared ReadOnly SJIS As Encoding = Encoding.GetEncoding("Shift_JIS")
     Protected ReadOnly Messages As New List(Of String)
+    Private Shared ReadOnly opened As New List(Of Form1)
     Protected Dialog As Action(Of Form)
     Private ReadOnly answerer As New Timer With {.Interval = 50}
 
@@ -45,6 +47,7 @@ Public MustInherit Class FormTest
 
     Protected Shared Function OpenForm1() As Form1
         Dim form As New Form1()
+        opened.Add(form)
         form.Show()
         Application.DoEvents()
         Return form
@@ -78,6 +81,12 @@ Public MustInherit Class FormTest
         For Each open In Application.OpenForms.Cast(Of Form)().ToList()
             open.Close()
         Next
+        For Each form In opened
+            form.WebBrowser1.Stop()
+            form.Timer1.Enabled = False
+            form.Timer2.Enabled = False
+        Next
+        opened.Clear()
         Application.DoEvents()
     End Sub
 End Class
