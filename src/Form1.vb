@@ -49,11 +49,14 @@ Public Class Form1
     Private Sub ReadUserInfo()
         If My.Settings.IsDeleteKeyword = False Then
             ' The saved position is restored only when the keyword file is not rewritten, because
-            ' the rewrite drops blank lines and shifts every later keyword up.
+            ' the rewrite drops blank lines and shifts every later keyword up. Otherwise the run
+            ' starts again from StartCount.
             currentIndex = My.Settings.currentIndex
             If currentIndex < -1 Then
                 currentIndex = -1
             End If
+        Else
+            currentIndex = -1
         End If
         If String.IsNullOrEmpty(My.Settings.KeywordFilePath) Then
             My.Settings.KeywordFilePath = Application.StartupPath + "\Amazon\Keyword.txt"
@@ -201,8 +204,9 @@ Public Class Form1
             End If
             ' StartCount is 1-based and the keyword step adds one before reading, so subtracting 2
             ' leaves the index just before the first keyword. For example, StartCount 1 gives -1,
-            ' and the first keyword read is index 0.
-            currentIndex = My.Settings.StartCount - 2
+            ' and the first keyword read is index 0. A position past it (restored, or reached
+            ' before a failed step) is kept, so the run goes on from there.
+            currentIndex = Math.Max(currentIndex, My.Settings.StartCount - 2)
             System.GC.Collect()
             System.GC.WaitForPendingFinalizers()
 

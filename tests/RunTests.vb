@@ -115,7 +115,10 @@ Public Class RunTests
 
     <Fact>
     Public Sub PauseStopsTheRunAndRunResumesIt()
-        WriteText("Amazon\ftp.txt", Servers.FtpLine("pause"))
+        ' The saved position (after the first keyword) is where the run starts and resumes.
+        WriteText("Amazon\Keyword.txt", "コーヒー" + vbCrLf + "紅茶")
+        WriteText("Amazon\ftp.txt", Servers.FtpLine("done") + vbCrLf + Servers.FtpLine("pause"))
+        MySettings.Default.currentIndex = 0
         Dim form = OpenForm1()
         form.Button1.PerformClick()
         Assert.True(Pump(Function() form.WebBrowser1.Document IsNot Nothing, 10))
@@ -126,7 +129,8 @@ Public Class RunTests
         Assert.Null(Page("pause", "index.html"))
         form.Button1.PerformClick()
         Assert.True(Pump(Function() form.IsDisposed, 90))
-        Assert.NotNull(Page("pause", "index.html"))
+        Assert.Contains("紅茶", Page("pause", "index.html"))
+        Assert.Null(Page("done", "index.html"))
     End Sub
 
     <Fact>
