@@ -709,9 +709,10 @@ Public Class Form1
                 End If
 
                 Dim baseUserName As String = userName
-                ' Any failure, such as the directory already existing, moves to the next number
-                ' and tries again. The loop ends only when the creation succeeds or is skipped,
-                ' and userName keeps the last directory tried.
+                ' A refusal (550), such as the directory already existing, moves to the next
+                ' number and tries again. Any other failure, such as an unreachable server or a
+                ' failed sign-in, ends the loop like a success or a skip, and userName keeps the
+                ' last directory tried.
                 While (True)
                     'フォルダ作成
                     Try
@@ -732,6 +733,10 @@ Public Class Form1
                         If ex.GetType.Equals(GetType(WebException)) = False Then
                             'ファイルが存在しない時だけ無視する
                             DebugUtil.CatchException(ex, False)
+                        End If
+                        Dim ftpRes As FtpWebResponse = TryCast(TryCast(ex, WebException)?.Response, FtpWebResponse)
+                        If ftpRes Is Nothing OrElse ftpRes.StatusCode <> FtpStatusCode.ActionNotTakenFileUnavailable Then
+                            Exit While
                         End If
                         ftpDirectoryIndex += 1
                     Finally

@@ -123,11 +123,11 @@ Public NotInheritable Class Servers
         Return $"amazon,amazon,127.0.0.1:{ftpPort}/{folder},www.example.com/{folder}"
     End Function
 
-    Private Shared Function Quiet(command As String) As Process
+    Public Shared Function Quiet(command As String) As Process
         Return Process.Start(New ProcessStartInfo("/bin/sh", "-c 'exec " + command + " >/dev/null 2>&1'") With {.UseShellExecute = False})
     End Function
 
-    Private Shared Function FreePort() As Integer
+    Public Shared Function FreePort() As Integer
         Dim listener As New TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
