@@ -310,7 +310,7 @@ Public Class Form1
                     ' parentLinkIndex counts the anchors already passed on this results page, so
                     ' each return via GoBack clicks the next get-html link instead of the same one
                     ' again. It is reset to 0 for the next results page and for each new keyword.
-                    If cnt >= parentLinkIndex Then
+                    If cnt > parentLinkIndex Then
                         parentLinkIndex = parentLinkIndex + 1
                         If element.href IsNot Nothing AndAlso element.href.Contains("get-html.html?") Then
                             element.click()
