@@ -764,19 +764,19 @@ Public Class Form1
                         ftpReq.UseBinary = False
                         ftpReq.UsePassive = My.Settings.UsePassive
                         ftpReq.Timeout = My.Settings.FTPTimeout
-                        Dim reqStream As Stream = ftpReq.GetRequestStream()
-                        Dim readStream As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                        Dim buffer As Byte() = New Byte(1023) {}
-                        Dim length As Integer = 0
-                        While (True)
-                            length = readStream.Read(buffer, 0, buffer.Length)
-                            If length = 0 Then
-                                Exit While
-                            End If
-                            reqStream.Write(buffer, 0, length)
-                        End While
-                        readStream.Close()
-                        reqStream.Close()
+                        Using reqStream As Stream = ftpReq.GetRequestStream(), readStream As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                            Dim buffer As Byte() = New Byte(1023) {}
+                            Dim length As Integer = 0
+                            While (True)
+                                length = readStream.Read(buffer, 0, buffer.Length)
+                                If length = 0 Then
+                                    Exit While
+                                End If
+                                reqStream.Write(buffer, 0, length)
+                            End While
+                            readStream.Close()
+                            reqStream.Close()
+                        End Using
                         response = CType(ftpReq.GetResponse(), FtpWebResponse)
                     Catch ex As Exception
                         DebugUtil.DebugWriter("UP:" + userName + fileName.Substring(fileName.LastIndexOf("\") + 1) + vbCrLf + fileName + vbCrLf + ex.ToString)
