@@ -107,7 +107,7 @@ Public NotInheritable Class Servers
         FtpRoot = Path.Combine(Path.GetTempPath(), "ftp-" + Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(FtpRoot)
         processes.Add(Quiet("mono " + Path.Combine(Application.StartupPath, "Site.exe") + $" {sitePort} associate-22 password"))
-        processes.Add(Quiet($"/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p {ftpPort} -w -d {FtpRoot} -u amazon -P amazon"))
+        processes.Add(FtpServer(ftpPort))
         Environment.SetEnvironmentVariable("WEBBROWSER_SERVER", $"http://127.0.0.1:{sitePort}/")
         For Each port In {sitePort, ftpPort}
             Dim watch = Stopwatch.StartNew()
@@ -117,13 +117,19 @@ Public NotInheritable Class Servers
         Next
     End Sub
 
-    ''' <summary>An ftp.txt line for a folder of the FTP server, which it creates.</summary>
-    Public Shared Function FtpLine(folder As String) As String
+    ''' <summary>An ftp.txt line for a folder of the FTP server (or of one on another port),
+    ''' which it creates.</summary>
+    Public Shared Function FtpLine(folder As String, Optional port As Integer = 0) As String
         Directory.CreateDirectory(Path.Combine(FtpRoot, folder))
-        Return $"amazon,amazon,127.0.0.1:{ftpPort}/{folder},www.example.com/{folder}"
+        Return $"amazon,amazon,127.0.0.1:{If(port = 0, ftpPort, port)}/{folder},www.example.com/{folder}"
     End Function
 
-    Public Shared Function Quiet(command As String) As Process
+    ''' <summary>pyftpdlib on a port, serving FtpRoot to amazon / amazon.</summary>
+    Public Shared Function FtpServer(port As Integer) As Process
+        Return Quiet($"/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p {port} -w -d {FtpRoot} -u amazon -P amazon")
+    End Function
+
+    Private Shared Function Quiet(command As String) As Process
         Return Process.Start(New ProcessStartInfo("/bin/sh", "-c 'exec " + command + " >/dev/null 2>&1'") With {.UseShellExecute = False})
     End Function
 

@@ -90,10 +90,9 @@ Public Class RunTests
         ' With no FTP server the run goes on after the first number; a server started on the port
         ' later ends the old loop over every number, so that the fault shows as a failure.
         Dim port = Servers.FreePort()
-        Servers.FtpLine("late")
-        WriteText("Amazon\ftp.txt", $"amazon,amazon,127.0.0.1:{port}/late,www.example.com/late")
+        WriteText("Amazon\ftp.txt", Servers.FtpLine("late", port))
         Dim late As Process = Nothing
-        Using timer As New Threading.Timer(Sub(state) late = Servers.Quiet($"/usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p {port} -w -d {Servers.FtpRoot} -u amazon -P amazon"), Nothing, 20000, Threading.Timeout.Infinite)
+        Using timer As New Threading.Timer(Sub(state) late = Servers.FtpServer(port), Nothing, 20000, Threading.Timeout.Infinite)
             RunToEnd()
         End Using
         late?.Kill()
