@@ -25,7 +25,7 @@ Public Class Form1
     Private linkTitleList As New ArrayList
     Private linkItemList As New ArrayList
     Private pastKeywordList As String = ""
-    Private pastKeywordList2 As String = ""
+    Private registList As String = ""
 
     Private ftpDirectoryIndex As Integer = 0
     Private parentLinkIndex As Integer = 0
@@ -125,7 +125,7 @@ Public Class Form1
                 End Try
             End If
             FileUtil.WriteFile(pastKeywordList, "pastKeywordList.txt")
-            FileUtil.WriteFile(pastKeywordList2, "RegistList.txt")
+            FileUtil.WriteFile(registList, "RegistList.txt")
             FileUtil.WriteFile(CStr(ftpDirectoryIndex), "ftpDirectoryIndex.txt")
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
@@ -812,7 +812,7 @@ Public Class Form1
             ' RegistList.txt maps each keyword to its public address.
             userName = userName.Replace(ftpData(2), ftpData(3))
 
-            pastKeywordList2 = pastKeywordList2 + userList(currentIndex) + "," + "http://" + userName.Replace("ftp://", "") + vbCrLf
+            registList = registList + userList(currentIndex) + "," + "http://" + userName.Replace("ftp://", "") + vbCrLf
         End If
 
         Call WriteUserInfo()
