@@ -14,7 +14,7 @@ Public Class Form1
 
     Private maxCount As Long = 0
     Private currentIndex As Long = -1
-    Private userList As String()
+    Private keywordList As String()
     Private ftpList As String()
     Private readerUrl As String = ""
     Private pastId As String = ""
@@ -63,10 +63,10 @@ Public Class Form1
             My.Settings.Save()
         End If
 
-        FileUtil.ReadFileByFullPath(userList, My.Settings.KeywordFilePath)
+        FileUtil.ReadFileByFullPath(keywordList, My.Settings.KeywordFilePath)
         ' The keyword count is fixed here, so lines added to the file during a run are not counted
         ' until it is read again.
-        maxCount = userList.GetLongLength(0)
+        maxCount = keywordList.GetLongLength(0)
 
         Dim loginDataArr As String() = {}
         FileUtil.ReadFile(loginDataArr, "Amazon\loginData.txt")
@@ -100,10 +100,10 @@ Public Class Form1
         Try
             If My.Settings.IsDeleteKeyword = True Then
                 Try
-                    If userList IsNot Nothing Then
+                    If keywordList IsNot Nothing Then
                         Dim tempKeyword As String
 
-                        tempKeyword = String.Join(vbNewLine, userList)
+                        tempKeyword = String.Join(vbNewLine, keywordList)
                         ' A single Replace pass leaves a blank line wherever three or more
                         ' newlines were in a row (three become two), so it repeats until no blank
                         ' line is left. Keywords cleared to "" then disappear from the rewritten
@@ -210,7 +210,7 @@ Public Class Form1
             System.GC.Collect()
             System.GC.WaitForPendingFinalizers()
 
-            If userList.Length > currentIndex Then
+            If keywordList.Length > currentIndex Then
                 Me.Text = String.Format(ME_TEXT, currentIndex + 1, maxCount)
 
                 '１行実行/再開
@@ -364,7 +364,7 @@ Public Class Form1
                 Me.Timer1.Enabled = isTimer1
                 Me.Timer2.Enabled = isTimer2
 
-                Dim userText As String
+                Dim keyword As String
                 While (True)
                     ' The index is saved before it advances, so the setting always holds the last
                     ' keyword that was started, and resuming continues from the one after it.
@@ -372,7 +372,7 @@ Public Class Form1
                     My.Settings.Save()
 
                     currentIndex = currentIndex + 1
-                    If userList.Length <= currentIndex Then
+                    If keywordList.Length <= currentIndex Then
                         Me.Timer1.Enabled = False
                         If My.Settings.ProcessEndExe.Length > 0 Then
                             Try
@@ -398,23 +398,23 @@ Public Class Form1
                         linkTitleList = New ArrayList
                         linkItemList = New ArrayList
 
-                        userText = userList(currentIndex).Trim
+                        keyword = keywordList(currentIndex).Trim
 
                         If My.Settings.IsUnique = True Then
                             'すでに登録済みのキーワードは登録しない
                             For Each pastText As String In pastKeywordList.Split(vbCr)
-                                If userText.Equals(pastText.Trim) Then
-                                    userText = ""
-                                    userList(currentIndex) = ""
+                                If keyword.Equals(pastText.Trim) Then
+                                    keyword = ""
+                                    keywordList(currentIndex) = ""
                                     WriteUserInfo()
                                     Exit For
                                 End If
                             Next
                         End If
-                        ' Blank lines and skipped duplicates leave userText empty, so the loop
+                        ' Blank lines and skipped duplicates leave keyword empty, so the loop
                         ' moves on to the next keyword. The loop leaves only with a keyword to
                         ' search or after the finishing steps when the list runs out.
-                        If String.IsNullOrEmpty(userText) = False Then
+                        If String.IsNullOrEmpty(keyword) = False Then
                             Exit While
                         End If
                     End If
@@ -425,7 +425,7 @@ Public Class Form1
                     Call DoUrl(readerUrl)
                     Exit Sub
                 End If
-                If HtmlUtil.SetHtmlTextArea(doc, "fieldKeywords", userText) = False Then
+                If HtmlUtil.SetHtmlTextArea(doc, "fieldKeywords", keyword) = False Then
                     Call DoUrl(readerUrl)
                     Exit Sub
                 End If
@@ -518,7 +518,7 @@ Public Class Form1
                 If fileCount >= My.Settings.PagingTarget OrElse i = linkItemList.Count - 1 Then
                     updateString = templateBody
                     updateString = updateString.Replace("%ASP%", ASP)
-                    updateString = updateString.Replace("%KEYWORD%", userList(currentIndex))
+                    updateString = updateString.Replace("%KEYWORD%", keywordList(currentIndex))
                     updateString = updateString.Replace("%ITEM%", itemString)
 
                     Dim replaceString As String = ""
@@ -806,13 +806,13 @@ Public Class Form1
 
         ' The keyword is recorded as done even when nothing was uploaded, so with IsUnique set it
         ' is skipped on later runs.
-        pastKeywordList = pastKeywordList + userList(currentIndex) + vbCrLf
+        pastKeywordList = pastKeywordList + keywordList(currentIndex) + vbCrLf
         If linkItemList.Count > 0 Then
             ' The upload path inside the FTP address is swapped for the public path, so
             ' RegistList.txt maps each keyword to its public address.
             userName = userName.Replace(ftpData(2), ftpData(3))
 
-            registList = registList + userList(currentIndex) + "," + "http://" + userName.Replace("ftp://", "") + vbCrLf
+            registList = registList + keywordList(currentIndex) + "," + "http://" + userName.Replace("ftp://", "") + vbCrLf
         End If
 
         Call WriteUserInfo()
