@@ -584,7 +584,7 @@ Public Class Form1
             DebugUtil.CatchException(ex, False)
         End Try
 
-        Dim userName As String = ""
+        Dim ftpUrl As String = ""
         Dim ftpData As String() = Nothing
         Try
             If My.Settings.IsMakeFTPDir = True Then
@@ -607,12 +607,12 @@ Public Class Form1
             Dim client As WebClient = New WebClient
             client.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
 
-            userName = ftpData(2)
-            If userName.StartsWith("ftp://") = False Then
-                userName = "ftp://" + userName
+            ftpUrl = ftpData(2)
+            If ftpUrl.StartsWith("ftp://") = False Then
+                ftpUrl = "ftp://" + ftpUrl
             End If
-            If userName.EndsWith("/") = False Then
-                userName = userName + "/"
+            If ftpUrl.EndsWith("/") = False Then
+                ftpUrl = ftpUrl + "/"
             End If
             Dim response As FtpWebResponse = Nothing
             Dim ftpReq As FtpWebRequest = Nothing
@@ -620,7 +620,7 @@ Public Class Form1
                 Dim isExists As Boolean = True
                 If linkItemList.Count > 0 Then
                     Try
-                        Dim myURI As Uri = New Uri(userName)
+                        Dim myURI As Uri = New Uri(ftpUrl)
                         ftpReq = CType(WebRequest.Create(myURI), FtpWebRequest)
                         ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                         ftpReq.Method = WebRequestMethods.Ftp.ListDirectory
@@ -708,17 +708,17 @@ Public Class Form1
                     End Try
                 End If
 
-                Dim baseUserName As String = userName
+                Dim baseFtpUrl As String = ftpUrl
                 ' A refusal (550), such as the directory already existing, moves to the next
                 ' number and tries again. Any other failure, such as an unreachable server or a
-                ' failed sign-in, ends the loop like a success or a skip, and userName keeps the
+                ' failed sign-in, ends the loop like a success or a skip, and ftpUrl keeps the
                 ' last directory tried.
                 While (True)
                     'フォルダ作成
                     Try
-                        userName = baseUserName & ftpDirectoryIndex & "/"
+                        ftpUrl = baseFtpUrl & ftpDirectoryIndex & "/"
                         If isExists = True AndAlso linkItemList.Count > 0 Then
-                            Dim myURI As Uri = New Uri(userName)
+                            Dim myURI As Uri = New Uri(ftpUrl)
                             ftpReq = CType(WebRequest.Create(myURI), FtpWebRequest)
                             ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                             ftpReq.Method = WebRequestMethods.Ftp.MakeDirectory
@@ -729,7 +729,7 @@ Public Class Form1
                         End If
                         Exit While
                     Catch ex As Exception
-                        DebugUtil.DebugWriter("SEND:" + userName + vbCrLf + ex.ToString)
+                        DebugUtil.DebugWriter("SEND:" + ftpUrl + vbCrLf + ex.ToString)
                         If ex.GetType.Equals(GetType(WebException)) = False Then
                             'ファイルが存在しない時だけ無視する
                             DebugUtil.CatchException(ex, False)
@@ -756,7 +756,7 @@ Public Class Form1
                     Try
                         Dim upName As String = Path.GetFileName(fileName)
 
-                        Dim upUri As Uri = New Uri(userName + upName)
+                        Dim upUri As Uri = New Uri(ftpUrl + upName)
                         ftpReq = CType(WebRequest.Create(upUri), FtpWebRequest)
                         ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                         ftpReq.Method = WebRequestMethods.Ftp.UploadFile
@@ -779,7 +779,7 @@ Public Class Form1
                         End Using
                         response = CType(ftpReq.GetResponse(), FtpWebResponse)
                     Catch ex As Exception
-                        DebugUtil.DebugWriter("UP:" + userName + fileName.Substring(fileName.LastIndexOf("\") + 1) + vbCrLf + fileName + vbCrLf + ex.ToString)
+                        DebugUtil.DebugWriter("UP:" + ftpUrl + fileName.Substring(fileName.LastIndexOf("\") + 1) + vbCrLf + fileName + vbCrLf + ex.ToString)
                         DebugUtil.CatchException(ex, False)
                     Finally
                         ' Each local file is deleted whether or not its upload succeeded, so Temp
@@ -810,9 +810,9 @@ Public Class Form1
         If linkItemList.Count > 0 Then
             ' The upload path inside the FTP address is swapped for the public path, so
             ' RegistList.txt maps each keyword to its public address.
-            userName = userName.Replace(ftpData(2), ftpData(3))
+            ftpUrl = ftpUrl.Replace(ftpData(2), ftpData(3))
 
-            registList = registList + keywordList(currentIndex) + "," + "http://" + userName.Replace("ftp://", "") + vbCrLf
+            registList = registList + keywordList(currentIndex) + "," + "http://" + ftpUrl.Replace("ftp://", "") + vbCrLf
         End If
 
         Call WriteUserInfo()
