@@ -16,7 +16,7 @@ Public Class Form1
     Private currentIndex As Long = -1
     Private keywordList As String()
     Private ftpList As String()
-    Private readerUrl As String = ""
+    Private signOutUrl As String = ""
     Private pastId As String = ""
     Private isStart As Boolean = True
     Private pastUrl As String = ""
@@ -221,8 +221,8 @@ Public Class Form1
                 isStart = True
                 ' Every keyword run starts by signing out. Any failed step reloads this same
                 ' address, which goes through the login branch again.
-                readerUrl = "http://affiliate.amazon.co.jp/gp/flex/associates/sign-out.html?ie=UTF8&action=sign-out"
-                Call DoUrl(readerUrl)
+                signOutUrl = "http://affiliate.amazon.co.jp/gp/flex/associates/sign-out.html?ie=UTF8&action=sign-out"
+                Call DoUrl(signOutUrl)
             Else
                 Me.Timer1.Enabled = False
                 Me.Timer2.Enabled = False
@@ -259,7 +259,7 @@ Public Class Form1
             If doc.title.Contains(errorString) = True Then
                 '無限ロード
                 currentIndex -= 1
-                Call DoUrl(readerUrl)
+                Call DoUrl(signOutUrl)
                 Exit Sub
             End If
 
@@ -276,11 +276,11 @@ Public Class Form1
                 isStart = False
                 'ログイン
                 If HtmlUtil.SetHtmlTextArea(doc, "username", loginId) = False Then
-                    Call DoUrl(readerUrl)
+                    Call DoUrl(signOutUrl)
                     Exit Sub
                 End If
                 If HtmlUtil.SetHtmlTextArea(doc, "password", loginPass) = False Then
-                    Call DoUrl(readerUrl)
+                    Call DoUrl(signOutUrl)
                     Exit Sub
                 End If
                 elements = doc.getElementsByTagName("Input")
@@ -422,11 +422,11 @@ Public Class Form1
 
                 theForm = doc.getElementById("productLinkSearch")
                 If theForm Is Nothing Then
-                    Call DoUrl(readerUrl)
+                    Call DoUrl(signOutUrl)
                     Exit Sub
                 End If
                 If HtmlUtil.SetHtmlTextArea(doc, "fieldKeywords", keyword) = False Then
-                    Call DoUrl(readerUrl)
+                    Call DoUrl(signOutUrl)
                     Exit Sub
                 End If
                 Dim searchBtn As HTMLInputElement = doc.getElementById("go_button")
