@@ -652,19 +652,19 @@ Public Class Form1
                             DebugUtil.DebugWriter("BEFORE>" & ftpDirectoryIndex)
                             DebugUtil.DebugWriter("0>" + fileList)
                             Dim lastDirectoryName As String = ""
-                            Dim scriptArr As String() = fileList.Split(vbCr)
-                            Dim scriptArr2 As String() = fileList.Split(vbLf)
-                            Dim scriptArr3 As String()
+                            Dim crLines As String() = fileList.Split(vbCr)
+                            Dim lfLines As String() = fileList.Split(vbLf)
+                            Dim listingLines As String()
                             ' Listings are split on whichever of CR or LF yields more pieces, so
                             ' single-LF and CR LF line endings both produce one entry per line.
-                            If scriptArr.Length > scriptArr2.Length Then
-                                scriptArr3 = scriptArr
+                            If crLines.Length > lfLines.Length Then
+                                listingLines = crLines
                             Else
-                                scriptArr3 = scriptArr2
+                                listingLines = lfLines
                             End If
                             While (True)
                                 Dim isItemExists As Boolean = False
-                                For Each dirLine As String In scriptArr3
+                                For Each dirLine As String In listingLines
                                     Dim tempArr As String() = dirLine.Split(" ")
                                     ' The name is taken as the last space-separated token of each
                                     ' listing line.
@@ -683,7 +683,7 @@ Public Class Form1
                                     Exit While
                                 End If
                             End While
-                            DebugUtil.DebugWriter("AFTER>" & ftpDirectoryIndex & "/" & lastDirectoryName & "/" & scriptArr.Length & "/" & scriptArr2.Length)
+                            DebugUtil.DebugWriter("AFTER>" & ftpDirectoryIndex & "/" & lastDirectoryName & "/" & crLines.Length & "/" & lfLines.Length)
                         End If
 
                         reader.Close()
