@@ -192,10 +192,10 @@ Public Class Form1
 
     Private Sub DoProcess()
         Call ReadUserInfo()
-        Call DoNext2()
+        Call DoNextKeyword()
     End Sub
 
-    Private Sub DoNext2()
+    Private Sub DoNextKeyword()
         Try
             ' Button1 enabled means the run is paused, so nothing continues until Start is pressed
             ' again.
@@ -237,12 +237,12 @@ Public Class Form1
 
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
-            Call DoNext2()
+            Call DoNextKeyword()
         Finally
         End Try
     End Sub
 
-    Private Sub DoNext3()
+    Private Sub DoPage()
         Dim doc As mshtml.HTMLDocument = Nothing
         Dim theForm As HTMLFormElement = Nothing
         Dim elements As IHTMLElementCollection = Nothing
@@ -335,7 +335,7 @@ Public Class Form1
                 Dim isTimer2 As Boolean = Timer2.Enabled
 
                 ' Both timers stay stopped during the trial checks, because a message box keeps
-                ' processing messages and a tick would otherwise run DoNext3 again underneath it.
+                ' processing messages and a tick would otherwise run DoPage again underneath it.
                 ' The previous timer states are put back once the checks pass.
                 Me.Timer1.Enabled = False
                 Me.Timer2.Enabled = False
@@ -470,7 +470,7 @@ Public Class Form1
             End If
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
-            Call DoNext2()
+            Call DoNextKeyword()
         Finally
             ' Timer1 is re-enabled on every exit, so a step that leaves the browser idle is
             ' handled again after the fallback delay.
@@ -842,7 +842,7 @@ Public Class Form1
 
     ''' <summary>
     ''' Each completed document restarts the fallback delay and arms Timer2. Timer2 disables itself
-    ''' on its tick, so it runs DoNext3 once per completion.
+    ''' on its tick, so it runs DoPage once per completion.
     ''' </summary>
     Private Sub WebBrowser1_DocumentCompleted(sender As System.Object, e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         Try
@@ -878,7 +878,7 @@ Public Class Form1
         Try
             Me.WebBrowser1.Stop()
             Me.Timer1.Enabled = False
-            DoNext3()
+            DoPage()
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
         End Try
@@ -887,7 +887,7 @@ Public Class Form1
     Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
         Try
             Me.Timer2.Enabled = False
-            DoNext3()
+            DoPage()
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
         End Try
