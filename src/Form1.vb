@@ -17,9 +17,6 @@ Public Class Form1
     Private keywordList As String()
     Private ftpList As String()
     Private signOutUrl As String = ""
-    Private pastId As String = ""
-    Private isStart As Boolean = True
-    Private pastUrl As String = ""
     Private loginId As String = ""
     Private loginPass As String = ""
     Private linkTitleList As New ArrayList
@@ -218,7 +215,6 @@ Public Class Form1
                     Exit Sub
                 End If
 
-                isStart = True
                 ' Every keyword run starts by signing out. Any failed step reloads this same
                 ' address, which goes through the login branch again.
                 signOutUrl = "http://affiliate.amazon.co.jp/gp/flex/associates/sign-out.html?ie=UTF8&action=sign-out"
@@ -273,7 +269,6 @@ Public Class Form1
             If url.Equals("https://affiliate.amazon.co.jp/") OrElse url.StartsWith("https://affiliate.amazon.co.jp/gp/associates/join/landing") Then
                 ' The sign-in button is found by its visible label, since the code does not look
                 ' it up by id.
-                isStart = False
                 'ログイン
                 If HtmlUtil.SetHtmlTextArea(doc, "username", loginId) = False Then
                     Call DoUrl(signOutUrl)
@@ -604,9 +599,6 @@ Public Class Form1
                 ftpData = ftpText.Split(",")
             End If
 
-            Dim client As WebClient = New WebClient
-            client.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
-
             ftpUrl = ftpData(2)
             If ftpUrl.StartsWith("ftp://") = False Then
                 ftpUrl = "ftp://" + ftpUrl
@@ -796,9 +788,6 @@ Public Class Form1
                     End Try
                 Next
             End If
-
-            client.Dispose()
-            client = Nothing
 
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
