@@ -478,11 +478,9 @@ Public Class Form1
         Me.Timer2.Enabled = False
 
         Try
-            Dim tempFiles As String() = {}
             ' Temp is emptied first because the upload step sends every file in Temp, so leftover
             ' pages from an earlier keyword would go up with this one.
-            tempFiles = Directory.GetFiles("Temp")
-            For Each fl As String In tempFiles
+            For Each fl As String In Directory.GetFiles("Temp")
                 Try
                     File.Delete(fl)
                 Catch ex As Exception
@@ -612,8 +610,7 @@ Public Class Form1
                 Dim isExists As Boolean = True
                 If linkItemList.Count > 0 Then
                     Try
-                        Dim myURI As Uri = New Uri(ftpUrl)
-                        ftpReq = CType(WebRequest.Create(myURI), FtpWebRequest)
+                        ftpReq = CType(WebRequest.Create(New Uri(ftpUrl)), FtpWebRequest)
                         ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                         ftpReq.Method = WebRequestMethods.Ftp.ListDirectory
                         ftpReq.KeepAlive = False
@@ -639,8 +636,7 @@ Public Class Form1
                             Next
                         Else
                             '空いているディレクトリを調べる場合
-                            Dim startDateTime As DateTime = DateTime.Now
-                            DebugUtil.DebugWriter(startDateTime.ToString)
+                            DebugUtil.DebugWriter(DateTime.Now.ToString)
                             DebugUtil.DebugWriter("BEFORE>" & ftpDirectoryIndex)
                             DebugUtil.DebugWriter("0>" + fileList)
                             Dim lastDirectoryName As String = ""
@@ -710,8 +706,7 @@ Public Class Form1
                     Try
                         ftpUrl = baseFtpUrl & ftpDirectoryIndex & "/"
                         If isExists = True AndAlso linkItemList.Count > 0 Then
-                            Dim myURI As Uri = New Uri(ftpUrl)
-                            ftpReq = CType(WebRequest.Create(myURI), FtpWebRequest)
+                            ftpReq = CType(WebRequest.Create(New Uri(ftpUrl)), FtpWebRequest)
                             ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                             ftpReq.Method = WebRequestMethods.Ftp.MakeDirectory
                             ftpReq.KeepAlive = False
@@ -748,8 +743,7 @@ Public Class Form1
                     Try
                         Dim upName As String = Path.GetFileName(fileName)
 
-                        Dim upUri As Uri = New Uri(ftpUrl + upName)
-                        ftpReq = CType(WebRequest.Create(upUri), FtpWebRequest)
+                        ftpReq = CType(WebRequest.Create(New Uri(ftpUrl + upName)), FtpWebRequest)
                         ftpReq.Credentials = New NetworkCredential(ftpData(0), ftpData(1))
                         ftpReq.Method = WebRequestMethods.Ftp.UploadFile
                         ftpReq.KeepAlive = False
