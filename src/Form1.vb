@@ -234,7 +234,6 @@ Public Class Form1
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
             Call DoNextKeyword()
-        Finally
         End Try
     End Sub
 
@@ -760,8 +759,6 @@ Public Class Form1
                                 End If
                                 reqStream.Write(buffer, 0, length)
                             End While
-                            readStream.Close()
-                            reqStream.Close()
                         End Using
                         response = CType(ftpReq.GetResponse(), FtpWebResponse)
                     Catch ex As Exception
@@ -834,7 +831,6 @@ Public Class Form1
             Me.Timer2.Enabled = True
         Catch ex As Exception
             DebugUtil.CatchException(ex, False)
-        Finally
         End Try
     End Sub
 
